@@ -16,9 +16,10 @@ Public Class DOCCounter
     Private wdSaved As Boolean
 
     Public Sub New(ByVal fileName As String)
-        ' A file type with no shell verbs is rejected before Word is started.
+        ' On Windows, a file type with no shell verbs is rejected before Word is started. Other
+        ' platforms have no shell verbs for any file.
         Dim fileNameForOpen As New System.Diagnostics.ProcessStartInfo(fileName)
-        If fileNameForOpen.Verbs.Length = 0 Then
+        If fileNameForOpen.Verbs.Length = 0 AndAlso Environment.OSVersion.Platform = PlatformID.Win32NT Then
             Throw New Exception
         End If
         wa = New Word.Application()
@@ -68,11 +69,11 @@ Public Class DOCCounter
                 ' Restoring the flag lets the close discard whatever the extraction touched.
                 wd.Saved = wdSaved
                 wd.Close(Word.WdSaveOptions.wdDoNotSaveChanges)
-                Runtime.InteropServices.Marshal.ReleaseComObject(wd)
+                If Runtime.InteropServices.Marshal.IsComObject(wd) Then Runtime.InteropServices.Marshal.ReleaseComObject(wd)
                 ' wa is set only by the file-name constructor.
                 If Not wa Is Nothing Then
                     wa.Quit()
-                    Runtime.InteropServices.Marshal.ReleaseComObject(wa)
+                    If Runtime.InteropServices.Marshal.IsComObject(wa) Then Runtime.InteropServices.Marshal.ReleaseComObject(wa)
                 End If
             End If
         End Try

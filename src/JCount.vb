@@ -36,7 +36,7 @@ Public MustInherit Class Counter
             ' Marking the document saved and closing without saving keeps Word from prompting.
             wd.Saved = 1
             wd.Close(Word.WdSaveOptions.wdDoNotSaveChanges)
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(wd)
+            If System.Runtime.InteropServices.Marshal.IsComObject(wd) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(wd)
         Catch ex As Exception
             Throw
         Finally

@@ -214,7 +214,7 @@ Public Class MainForm
 
             ' The sub-item order must match the ListView1 columns: name, 半角英数単語, 単語, 文字, 全角と半ｶﾅ,
             ' 文字と空白, folder. The full path is both the image key and the item Name.
-            item = ListView1.Items.Add(New ListViewItem({IO.Path.GetFileName(value),
+            item = ListView1.Items.Add(New ListViewItem(New String() {IO.Path.GetFileName(value),
                             result.HanWords, result.Words, result.Chars,
                             result.ZenChars, result.CwithS,
                             IO.Path.GetDirectoryName(value)}, value))
@@ -228,19 +228,19 @@ Public Class MainForm
             ' These keys are the same strings as the ListView2 row labels and the ListView1 column
             ' headers.
             key = "単語"
-            Stat(key) += result.Words
+            Stat.Item(key) += result.Words
 
             key = "文字と空白"
-            Stat(key) += result.CwithS
+            Stat.Item(key) += result.CwithS
 
             key = "文字"
-            Stat(key) += result.Chars
+            Stat.Item(key) += result.Chars
 
             key = "全角と半ｶﾅ"
-            Stat(key) += result.ZenChars
+            Stat.Item(key) += result.ZenChars
 
             key = "半角英数単語"
-            Stat(key) += result.HanWords
+            Stat.Item(key) += result.HanWords
 
         End If
     End Sub

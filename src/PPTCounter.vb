@@ -1,5 +1,5 @@
 Imports PowerPoint = Microsoft.Office.Interop.PowerPoint
-Imports Office = Microsoft.Office.Interop.Office
+Imports Office = Microsoft.Office.Core
 Imports Word = Microsoft.Office.Interop.Word
 Imports Excel = Microsoft.Office.Interop.Excel
 ''' <summary>
@@ -43,7 +43,7 @@ Public Class PPTCounter
             If ppSaved Then
                 pp.Close()
             End If
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(pp)
+            If System.Runtime.InteropServices.Marshal.IsComObject(pp) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(pp)
         End Try
         
     End Sub

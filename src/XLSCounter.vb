@@ -57,7 +57,7 @@ Public Class XLSCounter
             Finally
                 ' The workbook is closed and released before its temporary sheet files are read.
                 xb.Close()
-                Runtime.InteropServices.Marshal.ReleaseComObject(xb)
+                If Runtime.InteropServices.Marshal.IsComObject(xb) Then Runtime.InteropServices.Marshal.ReleaseComObject(xb)
             End Try
             ExtractFromCSVFiles(sheetFiles)
         Catch ex As OperationCanceledException
