@@ -169,8 +169,9 @@ Public Class MainForm
     Private Sub 改版履歴ToolStripMenuItem_Click(sender As System.Object,
                                      e As System.EventArgs) _
                                     Handles 改版履歴ToolStripMenuItem.Click
-        ' A relative path, resolved against the current working directory.
-        Process.Start("history.txt")
+        ' A relative path, resolved against the current working directory. Mono hands no document
+        ' to the desktop's opener, so xdg-open is called where the platform is not Windows.
+        If Environment.OSVersion.Platform = PlatformID.Win32NT Then Process.Start("history.txt") Else Process.Start("xdg-open", "history.txt")
     End Sub
 
 #Region "BackgroundWorker1"
@@ -344,7 +345,8 @@ Public Class MainForm
                             Handles 更新をチェックUToolStripMenuItem.Click, _
                                     UpdateNotifyLabel.Click
 
-        Process.Start("http://software.example/jcount/")
+        ' As for history.txt, xdg-open opens the page where the platform is not Windows.
+        If Environment.OSVersion.Platform = PlatformID.Win32NT Then Process.Start("http://software.example/jcount/") Else Process.Start("xdg-open", "http://software.example/jcount/")
     End Sub
 
     Private Sub コピーCToolStripMenuItem_Click(

@@ -55,7 +55,7 @@ Namespace Microsoft.Office.Core
         Public Function Xml(ByVal partName As String) As XDocument
             Try
                 Using m As New MemoryStream(Bytes(partName))
-                    Return XDocument.Load(m)
+                    Return XDocument.Load(m, LoadOptions.PreserveWhitespace)
                 End Using
             Catch ex As Xml.XmlException
                 Throw New COMException("Malformed part " & partName, ex)
