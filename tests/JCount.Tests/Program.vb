@@ -3,28 +3,26 @@ Imports System.Threading
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ''' <summary>
-''' Starts JCount as its users do (My.Application on a thread of its own, with its message loop) and
-''' drives its main window from the tests through Invoke.
+''' Starts JCount as its users do (My.Application with its own message loop, on a thread of its own)
+''' and drives its main window from the tests through Invoke.
 ''' </summary>
 Friend Module Program
-    Private ReadOnly started As MainForm = Start()
+    Public ReadOnly Form As MainForm = Start()
 
     Private Function Start() As MainForm
         Dim app As New Thread(Sub() JCount.My.MyProject.Application.Run(New String() {}))
         app.SetApartmentState(ApartmentState.STA)
         app.IsBackground = True
         app.Start()
-        Do While JCount.My.MyProject.Application.OpenForms.Count = 0
+        ' Until the window has its handle, Invoke would run on the calling thread.
+        ' A JCount already running takes the start over (IsSingleInstance), and no window opens here.
+        Dim deadline As Date = Now.AddMinutes(1)
+        Do While JCount.My.MyProject.Application.OpenForms.Count = 0 OrElse Not JCount.My.MyProject.Application.OpenForms(0).InvokeRequired
+            If Now > deadline Then Throw New TimeoutException("JCount's main window did not open.")
             Thread.Sleep(50)
         Loop
         Return DirectCast(JCount.My.MyProject.Application.OpenForms(0), MainForm)
     End Function
-
-    Public ReadOnly Property Form As MainForm
-        Get
-            Return started
-        End Get
-    End Property
 
     Public Function OnForm(Of T)(ByVal f As Func(Of T)) As T
         Return DirectCast(Form.Invoke(f), T)
@@ -34,14 +32,19 @@ Friend Module Program
         Form.Invoke(a)
     End Sub
 
-    ''' <summary>Raises a control's event the way Windows Forms does, through its protected On… method.</summary>
+    ''' <summary>Raises a control's event as Windows Forms does, through its protected On… method.</summary>
     Public Sub Raise(ByVal target As Control, ByVal name As String, ByVal e As EventArgs)
-        GetType(Control).GetMethod("On" & name, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic, Nothing, New Type() {e.GetType()}, Nothing).Invoke(target, New Object() {e})
+        GetType(Control).GetMethod("On" & name, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic,
+                                   Nothing, New Type() {e.GetType()}, Nothing).Invoke(target, New Object() {e})
     End Sub
 
-    ''' <summary>Drops the paths on the main window and waits for the count to end.</summary>
+    Public Sub StartDrop(ByVal ParamArray paths() As String)
+        Raise(Form, "DragDrop", New DragEventArgs(New DataObject(DataFormats.FileDrop, paths), 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy))
+    End Sub
+
+    ''' <summary>Drops the paths on the main window and waits until the count has ended.</summary>
     Public Sub Drop(ByVal ParamArray paths() As String)
-        OnForm(Sub() Raise(Form, "DragDrop", New DragEventArgs(New DataObject(DataFormats.FileDrop, paths), 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy)))
+        OnForm(Sub() StartDrop(paths))
         WaitIdle()
     End Sub
 
@@ -52,7 +55,26 @@ Friend Module Program
         OnForm(Sub() Application.DoEvents())
     End Sub
 
-    Public Function Data(ByVal name As String) As String
-        Return Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "data", name)
+    Public Sub ClearAll()
+        OnForm(Sub() Form.Button1.PerformClick())
+    End Sub
+
+    ''' <summary>The texts of a list row from the given column on, joined by spaces.</summary>
+    Public Function Row(ByVal list As ListView, ByVal index As Integer, Optional ByVal first As Integer = 1, Optional ByVal count As Integer = 5) As String
+        Return OnForm(Function() String.Join(" ", list.Items(index).SubItems.Cast(Of ListViewItem.ListViewSubItem).Skip(first).Take(count).Select(Function(s) s.Text)))
+    End Function
+
+    ''' <summary>The totals (ListView2) in the order of the file list's columns.</summary>
+    Public Function Totals() As String
+        Return String.Join(" ", Enumerable.Range(0, 5).Select(Function(i) Row(Form.ListView2, i, 1, 1)))
+    End Function
+
+    ''' <summary>Copies a test file into a new folder, under another name where given.</summary>
+    Public Function Copy(ByVal name As String, Optional ByVal newName As String = Nothing, Optional ByVal folder As String = Nothing) As String
+        If folder Is Nothing Then folder = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString())).FullName
+        Dim target As String = Path.Combine(folder, If(newName, name))
+        Directory.CreateDirectory(Path.GetDirectoryName(target))
+        File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "data", name), target)
+        Return target
     End Function
 End Module
