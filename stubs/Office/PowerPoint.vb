@@ -217,7 +217,7 @@ Namespace Microsoft.Office.Interop.PowerPoint
         End Sub
     End Class
 
-    ''' <summary>Cells placed by a:gridCol widths and a:tr heights; a merged area's cells share its first cell's place.</summary>
+    ''' <summary>Cells placed by a:gridCol widths and a:tr heights; a merged area's cells share its first cell's place and text.</summary>
     Public Class Table
         Public ReadOnly Property Rows As New Items(Of Row)
 
@@ -238,7 +238,8 @@ Namespace Microsoft.Office.Interop.PowerPoint
                         oRow(ri, ci) = oRow(ri - 1, ci)
                         oCol(ri, ci) = oCol(ri - 1, ci)
                     End If
-                    Dim s As New Shape(frame.Pkg, frame.Part, tc)
+                    ' A merged area's cells hold its first cell's text, as in PowerPoint.
+                    Dim s As New Shape(frame.Pkg, frame.Part, trs(oRow(ri, ci)).<a:tc>(oCol(ri, ci)))
                     s.Left = frame.Left + CSng(widths.Take(oCol(ri, ci)).Sum() / 12700)
                     s.Top = frame.Top + CSng(trs.Take(oRow(ri, ci)).Sum(Function(t) CLng(t.@h)) / 12700)
                     row.Cells.List.Add(New Cell(s))
