@@ -156,6 +156,7 @@ Public Class JobTests
                 OnForm(Sub() f.Close())
             Finally
                 server.Kill()
+                IO.File.Delete(file)
             End Try
         End Using
     End Sub
