@@ -76,6 +76,14 @@ Namespace Microsoft.Office.Core
             Return result
         End Function
 
+        ''' <summary>An embedded package opened by its ProgID as its application would: a Word document or an Excel workbook.</summary>
+        Public Function Embedded(ByVal partName As String, ByVal progId As String) As Object
+            Dim inner As New OpcPackage(Bytes(partName))
+            If progId Like "Word.Document.*" Then Return New Microsoft.Office.Interop.Word.Document(inner)
+            If progId Like "Excel.Sheet.*" Then Return New Microsoft.Office.Interop.Excel.Workbook(inner)
+            Throw New COMException("No stand-in for " & progId & ".")
+        End Function
+
         ''' <summary>The package's main part: the target of its officeDocument relationship.</summary>
         Public Function MainPart() As String
             Dim rel As XElement = Xml("/_rels/.rels").Root.Elements().FirstOrDefault(Function(r) r.@Type.EndsWith("/officeDocument"))

@@ -281,10 +281,7 @@ Namespace Microsoft.Office.Interop.PowerPoint
             Get
                 Dim target As String = Nothing
                 If Not frame.Pkg.Rels(frame.Part).TryGetValue(If(obj.@r:id, ""), target) Then Throw New COMException("The embedded object has no part.")
-                Dim inner As New OpcPackage(frame.Pkg.Bytes(target))
-                If ProgID.StartsWith("Word.Document.") Then Return New Word.Document(inner)
-                If ProgID.StartsWith("Excel.Sheet.") Then Return New Excel.Workbook(inner)
-                Throw New COMException("No server for " & ProgID & ".")
+                Return frame.Pkg.Embedded(target, ProgID)
             End Get
         End Property
     End Class

@@ -325,10 +325,7 @@ Namespace Microsoft.Office.Interop.Word
             Get
                 Dim part As String = Nothing
                 doc.Rels.TryGetValue(If(ole.@r:id, ""), part)
-                Dim pkg As New OpcPackage(doc.Pkg.Bytes(If(part, "")))
-                If ClassType Like "Word.Document.*" Then Return New Document(pkg)
-                If ClassType Like "Excel.Sheet.*" Then Return New Excel.Workbook(pkg)
-                Throw New COMException("No stand-in for " & ClassType & ".")
+                Return doc.Pkg.Embedded(If(part, ""), ClassType)
             End Get
         End Property
 
