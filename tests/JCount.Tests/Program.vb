@@ -15,7 +15,6 @@ Friend Module Program
         app.IsBackground = True
         app.Start()
         ' Until the window has its handle, Invoke would run on the calling thread.
-        ' A JCount already running takes the start over (IsSingleInstance), and no window opens here.
         Dim deadline As Date = Now.AddMinutes(1)
         Do While JCount.My.MyProject.Application.OpenForms.Count = 0 OrElse Not JCount.My.MyProject.Application.OpenForms(0).InvokeRequired
             If Now > deadline Then Throw New TimeoutException("JCount's main window did not open.")
