@@ -62,13 +62,13 @@ Namespace Microsoft.Office.Core
             End Try
         End Function
 
-        ''' <summary>The relationships of a part: id -> absolute part name (external targets left as they are).</summary>
-        Public Function Rels(ByVal partName As String) As Dictionary(Of String, String)
+        ''' <summary>The relationships of a part, of the given type where one is given: id -> absolute part name (external targets left as they are).</summary>
+        Public Function Rels(ByVal partName As String, Optional ByVal type As String = "") As Dictionary(Of String, String)
             Dim result As New Dictionary(Of String, String)
             Dim dir As String = partName.Substring(0, partName.LastIndexOf("/"c) + 1)
             Dim relsName As String = dir & "_rels/" & partName.Substring(dir.Length) & ".rels"
             If Not Has(relsName) Then Return result
-            For Each r As XElement In Xml(relsName).Root.Elements()
+            For Each r As XElement In Xml(relsName).Root.Elements().Where(Function(x) type = "" OrElse x.@Type.EndsWith("/" & type))
                 Dim target As String = r.@Target
                 If r.@TargetMode <> "External" Then target = Resolve(dir, target)
                 result(r.@Id) = target
@@ -82,13 +82,6 @@ Namespace Microsoft.Office.Core
             If progId Like "Word.Document.*" Then Return New Microsoft.Office.Interop.Word.Document(inner)
             If progId Like "Excel.Sheet.*" Then Return New Microsoft.Office.Interop.Excel.Workbook(inner)
             Throw New COMException("No stand-in for " & progId & ".")
-        End Function
-
-        ''' <summary>The package's main part: the target of its officeDocument relationship.</summary>
-        Public Function MainPart() As String
-            Dim rel As XElement = Xml("/_rels/.rels").Root.Elements().FirstOrDefault(Function(r) r.@Type.EndsWith("/officeDocument"))
-            If rel Is Nothing Then Throw New COMException("No main part.")
-            Return "/" & rel.@Target.TrimStart("/"c)
         End Function
 
         Private Shared Function Resolve(ByVal dir As String, ByVal target As String) As String

@@ -220,9 +220,12 @@ Namespace Microsoft.Office.Interop.Excel
         Public ReadOnly Property Type As MsoShapeType
             Get
                 Select Case el.Name.LocalName
-                    Case "grpSp" : Return MsoShapeType.msoGroup
-                    Case "pic" : Return MsoShapeType.msoPicture
-                    Case "graphicFrame" : Return MsoShapeType.msoChart
+                    Case "grpSp"
+                        Return MsoShapeType.msoGroup
+                    Case "pic"
+                        Return MsoShapeType.msoPicture
+                    Case "graphicFrame"
+                        Return MsoShapeType.msoChart
                     Case "sp"
                         If el.<xdr:txBody>.<a:bodyPr>.<a:prstTxWarp>.Any() Then Return MsoShapeType.msoTextEffect
                         If el.<xdr:nvSpPr>.<xdr:cNvSpPr>.@txBox = "1" Then Return MsoShapeType.msoTextBox
@@ -343,12 +346,11 @@ Namespace Microsoft.Office.Interop.Excel
             End Get
         End Property
 
-        ' The axes (not deleted) of the group; the primary ones are those of the first chart group.
+        ' The primary axes (not deleted): those of the first chart group.
         Public Function Axes(Optional ByVal Type As Object = Nothing, Optional ByVal AxisGroup As XlAxisGroup = XlAxisGroup.xlPrimary) As List(Of Axis)
             Dim plot As XElement = el.<c:plotArea>.First()
             Dim groups As List(Of XElement) = plot.Elements().Where(Function(e) e.Name.LocalName.EndsWith("Chart")).ToList()
-            Dim primary As List(Of String) = groups.Take(1).SelectMany(Function(g) g.<c:axId>).Select(Function(a) a.@val).ToList()
-            Dim ids As IEnumerable(Of String) = If(AxisGroup = XlAxisGroup.xlPrimary, primary, groups.SelectMany(Function(g) g.<c:axId>).Select(Function(a) a.@val).Except(primary))
+            Dim ids As List(Of String) = groups.Take(1).SelectMany(Function(g) g.<c:axId>).Select(Function(a) a.@val).ToList()
             Return plot.Elements().Where(Function(e) e.Name.LocalName.EndsWith("Ax") AndAlso ids.Contains(e.<c:axId>.@val) AndAlso e.<c:delete>.@val <> "1") _
                 .Select(Function(e) New Axis(e)).ToList()
         End Function

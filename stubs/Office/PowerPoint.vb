@@ -35,7 +35,7 @@ Namespace Microsoft.Office.Interop.PowerPoint
 
         ''' <summary>Slides in the order of p:sldIdLst; each slide part is read only when it is used.</summary>
         Friend Sub New(ByVal pkg As OpcPackage)
-            Dim main As String = If(Slide.RelOf(pkg, "/", "officeDocument"), "")
+            Dim main As String = If(pkg.Rels("/", "officeDocument").Values.FirstOrDefault(), "")
             Dim rels As Dictionary(Of String, String) = pkg.Rels(main)
             For Each id As XElement In pkg.Xml(main).Root.<p:sldIdLst>.<p:sldId>
                 Dim part As String = Nothing
@@ -75,20 +75,9 @@ Namespace Microsoft.Office.Interop.PowerPoint
         Public ReadOnly Property NotesPage As Slide
             Get
                 Load()
-                Return New Slide(pkg, RelOf(pkg, part, "notesSlide"))
+                Return New Slide(pkg, pkg.Rels(part, "notesSlide").Values.FirstOrDefault())
             End Get
         End Property
-
-        ''' <summary>The target of the first relationship of a part whose type ends in the given name.</summary>
-        Friend Shared Function RelOf(ByVal pkg As OpcPackage, ByVal part As String, ByVal type As String) As String
-            Dim dir As String = part.Substring(0, part.LastIndexOf("/"c) + 1)
-            Dim relsName As String = dir & "_rels/" & part.Substring(dir.Length) & ".rels"
-            If Not pkg.Has(relsName) Then Return Nothing
-            For Each rel As XElement In pkg.Xml(relsName).Root.Elements()
-                If rel.@Type.EndsWith("/" & type) Then Return pkg.Rels(part)(rel.@Id)
-            Next
-            Return Nothing
-        End Function
     End Class
 
     Public Class Shapes

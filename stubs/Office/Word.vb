@@ -112,9 +112,12 @@ Namespace Microsoft.Office.Interop.Word
                 If n.Name = ns + "txbxContent" Then Continue For
                 If n.Parent.Name = ns + "r" AndAlso n.Name.Namespace = ns Then
                     Select Case n.Name.LocalName
-                        Case "t" : sb.Append(n.Value)
-                        Case "tab" : sb.Append(vbTab)
-                        Case "br", "cr" : sb.Append(If(n.@w:type = "page", vbFormFeed, vbVerticalTab))
+                        Case "t"
+                            sb.Append(n.Value)
+                        Case "tab"
+                            sb.Append(vbTab)
+                        Case "br", "cr"
+                            sb.Append(If(n.@w:type = "page", vbFormFeed, vbVerticalTab))
                     End Select
                 End If
                 sb.Append(StoryText(n))
@@ -138,25 +141,39 @@ Namespace Microsoft.Office.Interop.Word
             Dim inWord As Boolean
             While i < s.Length
                 c = AscW(s(i))
-                If Char.IsSurrogatePair(s, i) Then c = Char.ConvertToUtf32(s, i) : i += 1
+                If Char.IsSurrogatePair(s, i) Then
+                    c = Char.ConvertToUtf32(s, i)
+                    i += 1
+                End If
                 i += 1
                 Select Case c
                     Case 10 To 13
                         inWord = False
                     Case 9, 32, &H3000
-                        inWord = False : spaces += 1
+                        inWord = False
+                        spaces += 1
                     Case &H1100 To &H11FF, &H2E80 To &H9FFF, &HAC00 To &HD7FF, &HF900 To &HFAFF, &HFE30 To &HFE4F, &HFF01 To &HFFEE, &H20000 To &H3FFFF
-                        inWord = False : farEast += 1 : words += 1 : chars += 1
+                        inWord = False
+                        farEast += 1
+                        words += 1
+                        chars += 1
                     Case Else
                         chars += 1
-                        If Not inWord Then words += 1 : inWord = True
+                        If Not inWord Then
+                            words += 1
+                            inWord = True
+                        End If
                 End Select
             End While
             Select Case Statistic
-                Case WdStatistic.wdStatisticWords : Return words
-                Case WdStatistic.wdStatisticCharacters : Return chars
-                Case WdStatistic.wdStatisticCharactersWithSpaces : Return chars + spaces
-                Case WdStatistic.wdStatisticFarEastCharacters : Return farEast
+                Case WdStatistic.wdStatisticWords
+                    Return words
+                Case WdStatistic.wdStatisticCharacters
+                    Return chars
+                Case WdStatistic.wdStatisticCharactersWithSpaces
+                    Return chars + spaces
+                Case WdStatistic.wdStatisticFarEastCharacters
+                    Return farEast
             End Select
             Throw New COMException("Statistic not available.")
         End Function
@@ -167,7 +184,8 @@ Namespace Microsoft.Office.Interop.Word
         Private value As String
 
         Friend Sub New(ByVal doc As Document, ByVal text As String)
-            Me.doc = doc : value = text
+            Me.doc = doc
+            value = text
         End Sub
 
         Public Property Text As String
@@ -186,17 +204,22 @@ Namespace Microsoft.Office.Interop.Word
         Private ReadOnly doc As Document, el, box As XElement
 
         Friend Sub New(ByVal doc As Document, ByVal el As XElement)
-            Me.doc = doc : Me.el = el
+            Me.doc = doc
+            Me.el = el
             box = el.Elements().Elements(GetXmlNamespace(w) + "txbxContent").FirstOrDefault()
         End Sub
 
         Public ReadOnly Property Type As MsoShapeType
             Get
                 Select Case el.Name.LocalName
-                    Case "wgp", "grpSp", "group" : Return MsoShapeType.msoGroup
-                    Case "wpc" : Return MsoShapeType.msoCanvas
-                    Case "chart" : Return MsoShapeType.msoChart
-                    Case "pic", "image" : Return MsoShapeType.msoPicture
+                    Case "wgp", "grpSp", "group"
+                        Return MsoShapeType.msoGroup
+                    Case "wpc"
+                        Return MsoShapeType.msoCanvas
+                    Case "chart"
+                        Return MsoShapeType.msoChart
+                    Case "pic", "image"
+                        Return MsoShapeType.msoPicture
                 End Select
                 If el.<v:textpath>.Any() Then Return MsoShapeType.msoTextEffect
                 If el.Parent.<o:OLEObject>.Any() Then Return MsoShapeType.msoEmbeddedOLEObject
@@ -243,7 +266,9 @@ Namespace Microsoft.Office.Interop.Word
         Private ReadOnly doc As Document, el, path As XElement
 
         Friend Sub New(ByVal doc As Document, ByVal el As XElement, ByVal path As XElement)
-            Me.doc = doc : Me.el = el : Me.path = path
+            Me.doc = doc
+            Me.el = el
+            Me.path = path
         End Sub
 
         Public ReadOnly Property Type As WdInlineShapeType
@@ -312,7 +337,8 @@ Namespace Microsoft.Office.Interop.Word
 
         Friend Sub New(ByVal doc As Document, ByVal ole As XElement)
             If ole Is Nothing Then Throw New COMException("This shape is not an OLE object.")
-            Me.doc = doc : Me.ole = ole
+            Me.doc = doc
+            Me.ole = ole
         End Sub
 
         Public ReadOnly Property ClassType As String
