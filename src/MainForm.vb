@@ -158,6 +158,8 @@ Public Class MainForm
 
     Private Sub CheckBox1_Click(sender As System.Object,
                           e As System.EventArgs) Handles CheckBox1.Click
+        ' Mono's binding does not follow the setting's PropertyChanged: the rows' tips are switched here too.
+        ListView2.ShowItemToolTips = CheckBox1.Checked
         If CheckBox1.Checked Then
             MsgBox("全ての説明を表示するには一度JCountを終了させて下さい")
         Else

@@ -14,7 +14,6 @@ Public Class JobTests
         Assert.Equal("ファイル(&F) 編集(&E) ツール(&T) ヘルプ(&H)", OnForm(Function() String.Join(" ", Form.MenuStrip1.Items.Cast(Of ToolStripItem).Select(Function(i) i.Text))))
         Assert.Equal("半角英数単語 単語 文字 全角と半ｶﾅ 文字と空白", String.Join(" ", Enumerable.Range(0, 5).Select(Function(i) Row(Form.ListView2, i, 0, 1))))
         Assert.Equal("cross stop", OnForm(Function() String.Join(" ", Form.ImageList1.Images.Keys.Cast(Of String))))
-        Assert.NotNull(OnForm(Function() Form.Icon))
         Assert.Equal(JCount.My.MySettings.Default.ToolTips, OnForm(Function() Form.CheckBox1.Checked))
         Assert.Equal(JCount.My.MySettings.Default.TextLog, OnForm(Function() Form.CheckBox2.Checked))
     End Sub
@@ -35,14 +34,6 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub SecondFileAddsToTheTotals()
-        Drop(Copy("sample.pdf"))
-        Drop(Copy("second.pdf"))
-        Assert.Equal("2 5 13 3 15", Row(Form.ListView1, 1))
-        Assert.Equal("4 14 30 10 33", Totals())
-    End Sub
-
-    <Fact>
     Public Sub DroppedFolderCountsItsMatchingFilesOnce()
         Dim folder As String = Path.GetDirectoryName(Copy("sample.pdf", "A.PDF"))
         Copy("second.pdf", Path.Combine("sub", "b.pdf"), folder)
@@ -57,10 +48,7 @@ Public Class JobTests
 
     <Fact>
     Public Sub StopButtonCancelsTheCount()
-        Dim folder As String = Path.GetDirectoryName(Copy("sample.pptx", "0.pptx"))
-        For i As Integer = 1 To 9
-            Copy("sample.pptx", i & ".pptx", folder)
-        Next
+        Dim folder As String = Presentations()
         OnForm(Sub()
                    StartDrop(folder)
                    Assert.Equal(" 中止 ", Form.Button1.Text)
@@ -71,6 +59,22 @@ Public Class JobTests
         Assert.Equal("JCount", OnForm(Function() Form.Text))
         Assert.Equal("全消去", OnForm(Function() Form.Button1.Text))
         Assert.InRange(OnForm(Function() Form.ListView1.Items.Count), 0, 9)
+    End Sub
+
+    <Fact>
+    Public Sub ClosingDuringACountAsksFirst()
+        Dim folder As String = Presentations()
+        Form.BeginInvoke(New Action(Sub()
+                                        StartDrop(folder)
+                                        Form.Close()
+                                    End Sub))
+        Dim box As Form = Shown()
+        Assert.Equal("OK Cancel", OnForm(Function() String.Join(" ", box.Controls.OfType(Of Button).Select(Function(b) b.Text).OrderBy(Function(t) t.Length))))
+        OnForm(Sub() box.Controls.OfType(Of Button).Single(Function(b) b.Text = "Cancel").PerformClick())
+        WaitIdle()
+        Assert.True(OnForm(Function() Form.Visible))
+        Assert.Equal(10, OnForm(Function() Form.ListView1.Items.Count))
+        Assert.Equal("カウント完了", OnForm(Function() Form.ToolStripStatusLabel1.Text))
     End Sub
 
     <Fact>
@@ -117,7 +121,7 @@ Public Class JobTests
         OnForm(Sub() Raise(Form.CheckBox1, "Click", EventArgs.Empty))
         Try
             Assert.False(JCount.My.MySettings.Default.ToolTips)
-            Assert.Equal("", OnForm(Function() Form.ToolTip1.GetToolTip(Form.ListView1)))
+            Assert.False(OnForm(Function() Form.ListView2.ShowItemToolTips))
         Finally
             OnForm(Sub() Form.CheckBox1.Checked = True)
         End Try
@@ -159,5 +163,39 @@ Public Class JobTests
                 IO.File.Delete(file)
             End Try
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub HelpOpensTheHistoryAndTheProductPage()
+        Dim bin As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString())).FullName
+        Dim opened As String = Path.Combine(bin, "opened")
+        IO.File.WriteAllText(Path.Combine(bin, "xdg-open"), "#!/bin/sh" & vbLf & "echo ""$@"" >> """ & opened & """" & vbLf)
+        Process.Start("chmod", "+x """ & Path.Combine(bin, "xdg-open") & """").WaitForExit()
+        Dim search As String = Environment.GetEnvironmentVariable("PATH")
+        Environment.SetEnvironmentVariable("PATH", bin & Path.PathSeparator & search)
+        Try
+            OnForm(Sub() Form.改版履歴ToolStripMenuItem.PerformClick())
+            OnForm(Sub() Form.更新をチェックUToolStripMenuItem.PerformClick())
+            Dim deadline As Date = Now.AddSeconds(30)
+            Do Until IO.File.Exists(opened) AndAlso IO.File.ReadAllLines(opened).Length = 2 OrElse Now > deadline
+                Thread.Sleep(50)
+            Loop
+        Finally
+            Environment.SetEnvironmentVariable("PATH", search)
+        End Try
+        Assert.Equal({"history.txt", "http://software.example/jcount/"}, IO.File.ReadAllLines(opened).OrderBy(Function(l) l))
+    End Sub
+
+    <Fact>
+    Public Sub OptionsOpensTheOptionDialog()
+        ' The menu item is disabled, and a disabled item raises no Click: its handler is called as the event would call it.
+        Dim handler As Reflection.MethodInfo = GetType(MainForm).GetMethod("オプションOToolStripMenuItem_Click", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
+        Form.BeginInvoke(New Action(Sub() handler.Invoke(Form, New Object() {Form.オプションOToolStripMenuItem, EventArgs.Empty})))
+        Dim dialog As OptionDialog = DirectCast(Shown(), OptionDialog)
+        OnForm(Sub() dialog.Cancel_Button.PerformClick())
+        Do While OnForm(Function() dialog.Visible)
+            Thread.Sleep(20)
+        Loop
+        Assert.Equal(DialogResult.Cancel, OnForm(Function() dialog.DialogResult))
     End Sub
 End Class

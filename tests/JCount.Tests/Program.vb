@@ -47,6 +47,17 @@ Friend Module Program
         WaitIdle()
     End Sub
 
+    ''' <summary>Waits for a window other than the main one to show, such as a dialog that a handler opened.</summary>
+    Public Function Shown() As Form
+        Dim deadline As Date = Now.AddSeconds(30)
+        Do
+            Dim f As Form = OnForm(Function() Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(o) o IsNot Form AndAlso o.Visible))
+            If f IsNot Nothing Then Return f
+            If Now > deadline Then Throw New TimeoutException("No dialog showed.")
+            Thread.Sleep(20)
+        Loop
+    End Function
+
     Public Sub WaitIdle()
         Do While OnForm(Function() Form.BackgroundWorker1.IsBusy)
             Thread.Sleep(20)
@@ -66,6 +77,15 @@ Friend Module Program
     ''' <summary>The totals (ListView2) in the order of the file list's columns.</summary>
     Public Function Totals() As String
         Return String.Join(" ", Enumerable.Range(0, 5).Select(Function(i) Row(Form.ListView2, i, 1, 1)))
+    End Function
+
+    ''' <summary>A new folder with ten copies of sample.pptx: a count that runs long enough to be stopped.</summary>
+    Public Function Presentations() As String
+        Dim folder As String = Path.GetDirectoryName(Copy("sample.pptx", "0.pptx"))
+        For i As Integer = 1 To 9
+            Copy("sample.pptx", i & ".pptx", folder)
+        Next
+        Return folder
     End Function
 
     ''' <summary>Copies a test file into a new folder, under another name where given.</summary>

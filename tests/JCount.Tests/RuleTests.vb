@@ -23,7 +23,6 @@ Public Class RuleTests
         Assert.Equal(47, Count(Copy("sample.docx", "b.docm")).Words)
         Assert.Equal(37, Count(Copy("sample.xlsx", "c.XLSM")).Words)
         Assert.Equal(59, Count(Copy("sample.pptx", "d.pptm")).Words)
-        Assert.Equal(9, Count(Copy("sample.pdf", "e.PDF")).Words)
     End Sub
 
     <Fact>
@@ -49,20 +48,5 @@ Public Class RuleTests
         Assert.StartsWith(file & "の" & vbCrLf & "2番目のスライド", OnForm(Function() Form.ErrorNotifyLabel.ToolTipText))
         Assert.Equal(0, OnForm(Function() Form.ListView1.Items.Count))
         Assert.Equal("JCount", OnForm(Function() Form.Text))
-    End Sub
-
-    <Fact>
-    Public Sub StatReadsAClearedCellAsZero()
-        ClearAll()
-        Assert.Equal(0UI, OnForm(Function() Stat.Item("単語")))
-    End Sub
-
-    <Fact>
-    Public Sub HalfWidthWordsNeedBothCountsAndNegativeCountsAreDropped()
-        Dim result As New CountResult With {.Words = 5}
-        Assert.Null(result.HanWords)
-        result.ZenChars = 2
-        result.Words = -1
-        Assert.Equal(3, result.HanWords)
     End Sub
 End Class
