@@ -62,13 +62,14 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub ClosingDuringACountAsksFirst()
+    Public Sub ExitDuringACountAsksFirst()
         Dim folder As String = Presentations()
         Form.BeginInvoke(New Action(Sub()
                                         StartDrop(folder)
-                                        Form.Close()
+                                        Form.終了XToolStripMenuItem.PerformClick()
                                     End Sub))
         Dim box As Form = Shown()
+        Assert.Equal("実行中のカウントを中止して終了します", Message(box))
         Assert.Equal("OK Cancel", OnForm(Function() String.Join(" ", box.Controls.OfType(Of Button).Select(Function(b) b.Text).OrderBy(Function(t) t.Length))))
         OnForm(Sub() box.Controls.OfType(Of Button).Single(Function(b) b.Text = "Cancel").PerformClick())
         WaitIdle()
@@ -166,7 +167,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub HelpOpensTheHistoryAndTheProductPage()
+    Public Sub HelpOpensTheHistoryAndTheProductPageAndShowsTheVersion()
         Dim bin As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString())).FullName
         Dim opened As String = Path.Combine(bin, "opened")
         IO.File.WriteAllText(Path.Combine(bin, "xdg-open"), "#!/bin/sh" & vbLf & "echo ""$@"" >> """ & opened & """" & vbLf)
@@ -184,6 +185,11 @@ Public Class JobTests
             Environment.SetEnvironmentVariable("PATH", search)
         End Try
         Assert.Equal({"history.txt", "http://software.example/jcount/"}, IO.File.ReadAllLines(opened).OrderBy(Function(l) l))
+        Form.BeginInvoke(New Action(Sub() Form.バージョン情報AToolStripMenuItem.PerformClick()))
+        Dim box As Form = Shown()
+        Assert.Equal("JCountについて", OnForm(Function() box.Text))
+        Assert.Equal("JCount version 1.04" & vbCr & vbCr & "Copyright © JCount", Message(box))
+        OnForm(Sub() box.Controls.OfType(Of Button).Single().PerformClick())
     End Sub
 
     <Fact>

@@ -58,6 +58,11 @@ Friend Module Program
         Loop
     End Function
 
+    ''' <summary>A message box's text, which Mono's MessageBox keeps in a field of its form and draws.</summary>
+    Public Function Message(ByVal box As Form) As String
+        Return OnForm(Function() CStr(box.GetType().GetField("msgbox_text", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(box)))
+    End Function
+
     Public Sub WaitIdle()
         Do While OnForm(Function() Form.BackgroundWorker1.IsBusy)
             Thread.Sleep(20)
