@@ -168,7 +168,7 @@ Public Class JobTests
 
     <Fact>
     Public Sub HelpOpensTheHistoryAndTheProductPageAndShowsTheVersion()
-        Dim bin As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString())).FullName
+        Dim bin As String = NewFolder()
         Dim opened As String = Path.Combine(bin, "opened")
         IO.File.WriteAllText(Path.Combine(bin, "xdg-open"), "#!/bin/sh" & vbLf & "echo ""$@"" >> """ & opened & """" & vbLf)
         Process.Start("chmod", "+x """ & Path.Combine(bin, "xdg-open") & """").WaitForExit()

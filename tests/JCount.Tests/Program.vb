@@ -93,9 +93,14 @@ Friend Module Program
         Return folder
     End Function
 
+    ''' <summary>A new empty folder under the temporary folder.</summary>
+    Public Function NewFolder() As String
+        Return Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString())).FullName
+    End Function
+
     ''' <summary>Copies a test file into a new folder, under another name where given.</summary>
     Public Function Copy(ByVal name As String, Optional ByVal newName As String = Nothing, Optional ByVal folder As String = Nothing) As String
-        If folder Is Nothing Then folder = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString())).FullName
+        If folder Is Nothing Then folder = NewFolder()
         Dim target As String = Path.Combine(folder, If(newName, name))
         Directory.CreateDirectory(Path.GetDirectoryName(target))
         File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "data", name), target)
