@@ -97,9 +97,10 @@ Public Class DOCCounter
     End Sub
 
     Protected Sub ExtractFrom(ByVal shape As Word.Shape)
-        ' Groups and canvases are walked recursively down to their leaf shapes.
+        ' Groups and canvases are walked recursively down to their leaf shapes. A canvas gives its
+        ' shapes as CanvasItems; GroupItems is for groups only.
         If shape.Type = Office.MsoShapeType.msoGroup Or shape.Type = Office.MsoShapeType.msoCanvas Then
-            For Each sh As Word.Shape In shape.GroupItems
+            For Each sh As Word.Shape In If(shape.Type = Office.MsoShapeType.msoCanvas, shape.CanvasItems, shape.GroupItems)
                 ExtractFrom(sh)
             Next
         ElseIf shape.Type = Office.MsoShapeType.msoTextEffect Then

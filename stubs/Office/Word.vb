@@ -229,16 +229,24 @@ Namespace Microsoft.Office.Interop.Word
             End Get
         End Property
 
-        ' Inner groups are flattened.
+        ' Inner groups are flattened. A canvas is no group: its shapes are its CanvasItems.
         Public ReadOnly Property GroupItems As IEnumerable(Of Shape)
             Get
-                If Type <> MsoShapeType.msoGroup AndAlso Type <> MsoShapeType.msoCanvas Then Throw New COMException("Not a group.")
+                If Type <> MsoShapeType.msoGroup Then Throw New COMException("Not a group.")
                 Dim items As New List(Of Shape)
                 For Each x As XElement In el.Elements().Where(AddressOf Document.IsShape)
                     Dim s As New Shape(doc, x)
                     If s.Type = MsoShapeType.msoGroup Then items.AddRange(s.GroupItems) Else items.Add(s)
                 Next
                 Return items
+            End Get
+        End Property
+
+        ' A canvas's own shapes; a group among them stays one shape.
+        Public ReadOnly Property CanvasItems As IEnumerable(Of Shape)
+            Get
+                If Type <> MsoShapeType.msoCanvas Then Throw New COMException("Not a canvas.")
+                Return el.Elements().Where(AddressOf Document.IsShape).Select(Function(x) New Shape(doc, x)).ToList()
             End Get
         End Property
 

@@ -20,6 +20,7 @@ Public Class JobTests
 
     <Theory>
     <InlineData("sample.docx", "14 47 86 33 97")>
+    <InlineData("canvas.docx", "6 13 28 7 32")>
     <InlineData("sample.xlsx", "18 37 90 19 97")>
     <InlineData("sample.pptx", "22 59 123 37 136")>
     <InlineData("sample.pdf", "2 9 17 7 18")>
