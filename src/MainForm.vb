@@ -33,6 +33,9 @@ Public Class MainForm
                                                      SplitContainer1.Panel2.DragDrop, _
                                                      Me.DragDrop
 
+        ' A drop while a count runs is ignored: the worker takes one drop at a time.
+        If BackgroundWorker1.IsBusy Then Return
+
         ' ドラッグアンドドロップ直後最初のフォーム操作は;
         ToolTip1.SetToolTip(ListView1, "") ' (1)ツールチップの消去
 

@@ -41,7 +41,12 @@ Public Class JobTests
         Copy("sample.pdf", ".hidden.pdf", folder)
         Copy("sample.pdf", "c.pdf.bak", folder)
         Copy("sample.pdf", "d.txt", folder)
-        Drop(folder)
+        ' A second drop while the count runs is ignored; one after it adds nothing.
+        OnForm(Sub()
+                   StartDrop(folder)
+                   StartDrop(folder)
+               End Sub)
+        WaitIdle()
         Drop(folder)
         Assert.Equal("A.PDF b.pdf", OnForm(Function() String.Join(" ", Form.ListView1.Items.Cast(Of ListViewItem).Select(Function(i) i.Text).OrderBy(Function(t) t))))
         Assert.Equal("4 14 30 10 33", Totals())
