@@ -184,7 +184,7 @@ Public Class MainForm
                            e As System.ComponentModel.DoWorkEventArgs) _
                        Handles BackgroundWorker1.DoWork
         ' Only these two exceptions mark the run as cancelled. Any other exception ends the work
-        ' and reaches RunWorkerCompleted as e.Error.
+        ' and reaches RunWorkerCompleted as e.Error, which shows it.
         Try
             setItemList(e.Argument)
         Catch ex As OperationCanceledException
@@ -256,8 +256,15 @@ Public Class MainForm
                           Handles BackgroundWorker1.RunWorkerCompleted
         Dim count As Integer = ListView1.Items.Count
 
+        ' A failure is shown on the error label, as a slide's error is, and is no completion.
+        If e.Error IsNot Nothing Then
+            ErrorNotifyLabel.Text = e.Error.Message
+            ErrorNotifyLabel.ToolTipText = e.Error.Message
+            ErrorNotifyLabel.Visible = True
+        End If
+
         ' カーソルを元に戻す
-        If Not e.Cancelled And count <> 0 Then
+        If e.Error Is Nothing And Not e.Cancelled And count <> 0 Then
             ToolStripStatusLabel1.Text = "カウント完了"
             Me.Text = "JCount - カウント完了"
         Else

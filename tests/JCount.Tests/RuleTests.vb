@@ -49,4 +49,14 @@ Public Class RuleTests
         Assert.Equal(0, OnForm(Function() Form.ListView1.Items.Count))
         Assert.Equal("JCount", OnForm(Function() Form.Text))
     End Sub
+
+    <Fact>
+    Public Sub FailedCountShowsItsErrorNotCompletion()
+        ClearAll()
+        Drop(Copy("sample.pdf"), Copy("damaged.docx"))
+        Assert.True(OnForm(Function() Form.ErrorNotifyLabel.Visible))
+        Assert.Equal("Missing part /word/embeddings/Microsoft_Excel_Worksheet.xlsx", OnForm(Function() Form.ErrorNotifyLabel.Text))
+        Assert.Equal(1, OnForm(Function() Form.ListView1.Items.Count))
+        Assert.Equal("JCount", OnForm(Function() Form.Text))
+    End Sub
 End Class
