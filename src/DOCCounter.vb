@@ -23,7 +23,14 @@ Public Class DOCCounter
             Throw New Exception
         End If
         wa = New Word.Application()
-        wd = wa.Documents.Open(fileName, False)
+        Try
+            wd = wa.Documents.Open(fileName, False)
+        Catch
+            ' The Word started for a file that can't be opened is quit here.
+            wa.Quit()
+            If Runtime.InteropServices.Marshal.IsComObject(wa) Then Runtime.InteropServices.Marshal.ReleaseComObject(wa)
+            Throw
+        End Try
         ' The Saved state is read before any work so it can be put back in the Finally block.
         wdSaved = wd.Saved
     End Sub
@@ -62,9 +69,10 @@ Public Class DOCCounter
         Catch ex As OperationCanceledException
             Throw
         Finally
-            ' Only a document that was unmodified on entry is closed and released. One with
-            ' pending edits is left open.
-            If wdSaved Then
+            ' A document opened here from its file is always closed, and its Word quit. A wrapped
+            ' document is closed and released only if it was unmodified on entry; one with pending
+            ' edits is left open.
+            If wdSaved OrElse wa IsNot Nothing Then
                 wd.Select()
                 ' Restoring the flag lets the close discard whatever the extraction touched.
                 wd.Saved = wdSaved

@@ -37,7 +37,11 @@ Public Class XLSCounter
     End Sub
 
     Public Overrides Sub ExtractText()
-        Dim sheetFiles As Hashtable = Nothing
+        Dim sheetFiles As New Hashtable
+        ' The alerts that saveAsText turns off are put back once the workbook is closed, because
+        ' the Excel that GetObject binds to may be the user's own.
+        Dim xa As Excel.Application = xb.Application
+        Dim alerts As Boolean = xa.DisplayAlerts
         Try
             Try
                 For Each sh As Excel.Worksheet In xb.Worksheets
@@ -51,20 +55,21 @@ Public Class XLSCounter
                 For Each chart As Excel.Chart In xb.Charts
                     ExtractFrom(chart)
                 Next
-                sheetFiles = saveAsText()
+                saveAsText(sheetFiles)
             Catch ex As OperationCanceledException
                 Throw
             Finally
                 ' The workbook is closed and released before its temporary sheet files are read.
                 xb.Close()
+                xa.DisplayAlerts = alerts
                 If Runtime.InteropServices.Marshal.IsComObject(xb) Then Runtime.InteropServices.Marshal.ReleaseComObject(xb)
             End Try
             ExtractFromCSVFiles(sheetFiles)
         Catch ex As OperationCanceledException
             Throw
         Finally
-            ' The temporary files are deleted even on failure or cancel. sheetFiles stays Nothing
-            ' if saving never finished.
+            ' The temporary files are deleted even on failure or cancel. saveAsText enters each
+            ' file as soon as it is created, so those of a save that failed part way are deleted too.
             If sheetFiles IsNot Nothing Then
                 For Each sheetFile As String In sheetFiles.Values
                     My.Computer.FileSystem.DeleteFile(sheetFile)
@@ -159,19 +164,17 @@ Public Class XLSCounter
             DoneCounter += 1
         Next
     End Sub
-    Private Function saveAsText() As Hashtable
+    Private Sub saveAsText(ByVal sheetFiles As Hashtable)
         ' Alerts are off so SaveAs can overwrite the empty file from GetTempFileName without a
         ' prompt.
         xb.Application.DisplayAlerts = False
-        Dim sheetFiles As New Hashtable
         For Each sh As Excel.Worksheet In xb.Worksheets
             Dim fileName As String = IO.Path.GetTempFileName()
             ' Sheet names are unique within a workbook, so no entry is overwritten.
             sheetFiles(sh.Name) = fileName
             sh.SaveAs(fileName, Excel.XlFileFormat.xlUnicodeText)
         Next
-        Return sheetFiles
-    End Function
+    End Sub
 
     Private Sub ExtractByFind(ByVal sheet As Excel.Worksheet)
         Dim cells As Object = sheet.Cells
