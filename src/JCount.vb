@@ -28,15 +28,20 @@ Public MustInherit Class Counter
 
         Try
             Dim c As Counter = createCounter(fileName)
+            ' A file that could not be opened has been reported by createCounter and gives no result.
+            If c Is Nothing Then Return Nothing
             c.ExtractText()
 
             Dim wd As Word.Document = New Word.Document
-            wd.Range.Text = countText
-            c.countByWordStat(wd)
-            ' Marking the document saved and closing without saving keeps Word from prompting.
-            wd.Saved = 1
-            wd.Close(Word.WdSaveOptions.wdDoNotSaveChanges)
-            If System.Runtime.InteropServices.Marshal.IsComObject(wd) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(wd)
+            Try
+                wd.Range.Text = countText
+                c.countByWordStat(wd)
+            Finally
+                ' Marking the document saved and closing without saving keeps Word from prompting.
+                wd.Saved = 1
+                wd.Close(Word.WdSaveOptions.wdDoNotSaveChanges)
+                If System.Runtime.InteropServices.Marshal.IsComObject(wd) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(wd)
+            End Try
         Catch ex As Exception
             Throw
         Finally
