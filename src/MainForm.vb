@@ -113,7 +113,8 @@ Public Class MainForm
         If IO.File.GetAttributes(fileName) _
                And IO.FileAttributes.Hidden Then Return
         ' A missing key gives Nothing, which CBool turns into False. Keys are full paths and are
-        ' added only in ProgressChanged, so a file already listed is not counted again.
+        ' added here once a file is counted, so a file already listed, or met earlier in the same
+        ' drop, is not counted again.
         If CBool(listData.Item(fileName)) Then Return
 
         ' The bar goes from 0 to 100 for each file, not across the whole drop.
@@ -121,6 +122,7 @@ Public Class MainForm
                         IO.Path.GetFileName(fileName))
         Dim result As CountResult = Counter.Count(fileName,
                                                   BackgroundWorker1)
+        If result IsNot Nothing Then listData.Item(fileName) = True
         BackgroundWorker1.ReportProgress(100, result)
     End Sub
 
@@ -225,9 +227,6 @@ Public Class MainForm
                             result.ZenChars, result.CwithS,
                             IO.Path.GetDirectoryName(value)}, value))
             item.Name = value
-
-            ' Records the path for the duplicate check in setItemInfo.
-            listData.Item(value) = True
 
             Dim key As String
 
@@ -414,8 +413,9 @@ Public Class MainForm
                       e As System.Windows.Forms.ListViewItemSelectionChangedEventArgs) _
                             Handles ListView1.ItemSelectionChanged,
                                     ListView2.ItemSelectionChanged
-        コピーCToolStripMenuItem.Enabled = e.IsSelected
-        ToolStripMenuItem2.Enabled = e.IsSelected
+        ' Copy stays possible while any row of the list is still selected.
+        コピーCToolStripMenuItem.Enabled = DirectCast(sender, ListView).SelectedItems.Count > 0
+        ToolStripMenuItem2.Enabled = DirectCast(sender, ListView).SelectedItems.Count > 0
     End Sub
 
     Private Sub ListView1_Enter(sender As Object,
