@@ -70,11 +70,9 @@ Public Class XLSCounter
         Finally
             ' The temporary files are deleted even on failure or cancel. saveAsText enters each
             ' file as soon as it is created, so those of a save that failed part way are deleted too.
-            If sheetFiles IsNot Nothing Then
-                For Each sheetFile As String In sheetFiles.Values
-                    My.Computer.FileSystem.DeleteFile(sheetFile)
-                Next
-            End If
+            For Each sheetFile As String In sheetFiles.Values
+                My.Computer.FileSystem.DeleteFile(sheetFile)
+            Next
         End Try
     End Sub
 
