@@ -88,7 +88,7 @@ Public Class MainForm
             ' recursively.
             If IO.Directory.Exists(fileName & IO.Path.DirectorySeparatorChar) Then
                 ' ディレクトリだった時の処理
-                fileName &= CType(IO.Path.DirectorySeparatorChar, String)
+                fileName &= IO.Path.DirectorySeparatorChar
 
                 ' ファイル一覧を取得
                 For Each childName In IO.Directory.GetFiles(fileName, "*.*",
@@ -212,7 +212,7 @@ Public Class MainForm
             ErrorNotifyLabel.Text = ex.Message
             ErrorNotifyLabel.Visible = True
             ErrorNotifyLabel.ToolTipText =
-                 CStr(DirectCast(ex.Data("MoreMessage"), String)).TrimEnd
+                 DirectCast(ex.Data("MoreMessage"), String).TrimEnd
         Else
             ' Any other state must be a CountResult, or DirectCast throws.
             Dim result As CountResult = DirectCast(e.UserState, CountResult)
@@ -228,24 +228,17 @@ Public Class MainForm
                             IO.Path.GetDirectoryName(value)}, value))
             item.Name = value
 
-            Dim key As String
-
             ' These keys are the same strings as the ListView2 row labels and the ListView1 column
             ' headers.
-            key = "単語"
-            Stat.Item(key) += result.Words
+            Stat.Item("単語") += result.Words
 
-            key = "文字と空白"
-            Stat.Item(key) += result.CwithS
+            Stat.Item("文字と空白") += result.CwithS
 
-            key = "文字"
-            Stat.Item(key) += result.Chars
+            Stat.Item("文字") += result.Chars
 
-            key = "全角と半ｶﾅ"
-            Stat.Item(key) += result.ZenChars
+            Stat.Item("全角と半ｶﾅ") += result.ZenChars
 
-            key = "半角英数単語"
-            Stat.Item(key) += result.HanWords
+            Stat.Item("半角英数単語") += result.HanWords
 
         End If
     End Sub
@@ -289,7 +282,7 @@ Public Class MainForm
         ToolStripProgressBar1.Visible = False
     End Sub
 
-    Private Sub Form1_FormClosing(
+    Private Sub MainForm_FormClosing(
                           sender As Object,
                           e As System.Windows.Forms.FormClosingEventArgs) _
                       Handles Me.FormClosing
@@ -309,7 +302,7 @@ Public Class MainForm
     End Sub
 #End Region
 
-    Private Sub Form1_Load(
+    Private Sub MainForm_Load(
                       sender As System.Object,
                       e As System.EventArgs) Handles MyBase.Load
 
