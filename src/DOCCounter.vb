@@ -18,8 +18,8 @@ Public Class DOCCounter
     Public Sub New(ByVal fileName As String)
         ' On Windows, a file type with no shell verbs is rejected before Word is started. Other
         ' platforms have no shell verbs for any file.
-        Dim fileNameForOpen As New System.Diagnostics.ProcessStartInfo(fileName)
-        If fileNameForOpen.Verbs.Length = 0 AndAlso Environment.OSVersion.Platform = PlatformID.Win32NT Then
+        Dim startInfo As New System.Diagnostics.ProcessStartInfo(fileName)
+        If startInfo.Verbs.Length = 0 AndAlso Environment.OSVersion.Platform = PlatformID.Win32NT Then
             Throw New Exception
         End If
         wa = New Word.Application()

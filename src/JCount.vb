@@ -38,7 +38,7 @@ Public MustInherit Class Counter
                 c.countByWordStat(wd)
             Finally
                 ' Marking the document saved and closing without saving keeps Word from prompting.
-                wd.Saved = 1
+                wd.Saved = True
                 wd.Close(Word.WdSaveOptions.wdDoNotSaveChanges)
                 If System.Runtime.InteropServices.Marshal.IsComObject(wd) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(wd)
             End Try
@@ -71,7 +71,7 @@ Public MustInherit Class Counter
         Try
             ' Trailing x and m are trimmed so that both formats map to the same counter, e.g.
             ' "a.DOCX" becomes "a.doc" and "b.xlsm" becomes "b.xls".
-            Dim ext As Object = fileName.ToLower.TrimEnd("x"c, "m"c)
+            Dim ext As String = fileName.ToLower.TrimEnd("x"c, "m"c)
             If ext.EndsWith(".doc") Then
                 Return New DOCCounter(fileName)
             End If

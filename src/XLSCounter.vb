@@ -130,36 +130,36 @@ Public Class XLSCounter
     ''' tab or line break that split them.
     ''' </summary>
     Private Sub ExtractFromCSVFiles(ByVal sheetFiles As Hashtable)
-        ' Empty fields produce no match, so blank cells add nothing.
-        Static spliter As New Text.RegularExpressions.Regex("[^\t]+")
+        ' Empty pieces produce no match, so blank cells add nothing.
+        Static splitter As New Text.RegularExpressions.Regex("[^\t]+")
         Static quote As New Text.RegularExpressions.Regex("""")
-        Dim DoneCounter As Integer
+        Dim sheetsDone As Integer
         For Each key As String In sheetFiles.Keys
             ' The sheet name is counted as text too.
             addString(key)
             Dim lines() As String = IO.File.ReadAllLines(sheetFiles(key))
-            Dim FormerLines As String = Nothing
-            Dim FormerIndex As Integer = 0
+            Dim field As String = Nothing
+            Dim linesDone As Integer = 0
             For Each lineContent As String In lines
-                Dim MC As Text.RegularExpressions.MatchCollection = spliter.Matches(lineContent)
-                Dim NextIndex As Integer
-                For NextIndex = 0 To MC.Count - 1
-                    FormerLines &= MC(NextIndex).Value
-                    If NextIndex = MC.Count - 1 AndAlso quote.Matches(FormerLines).Count Mod 2 = 1 Then
-                        FormerLines &= vbCrLf
-                    ElseIf quote.Matches(FormerLines).Count Mod 2 = 1 Then
-                        FormerLines &= vbTab
+                Dim pieces As Text.RegularExpressions.MatchCollection = splitter.Matches(lineContent)
+                Dim i As Integer
+                For i = 0 To pieces.Count - 1
+                    field &= pieces(i).Value
+                    If i = pieces.Count - 1 AndAlso quote.Matches(field).Count Mod 2 = 1 Then
+                        field &= vbCrLf
+                    ElseIf quote.Matches(field).Count Mod 2 = 1 Then
+                        field &= vbTab
                     Else
-                        FormerLines = Text.RegularExpressions.Regex.Replace(FormerLines, "^""(.+)""$", "$1", Text.RegularExpressions.RegexOptions.Singleline)
-                        FormerLines = Text.RegularExpressions.Regex.Replace(FormerLines, """""", """")
-                        addString(FormerLines)
-                        FormerLines = Nothing
+                        field = Text.RegularExpressions.Regex.Replace(field, "^""(.+)""$", "$1", Text.RegularExpressions.RegexOptions.Singleline)
+                        field = Text.RegularExpressions.Regex.Replace(field, """""", """")
+                        addString(field)
+                        field = Nothing
                     End If
                 Next
-                FormerIndex += 1
-                worker.ReportProgress(CInt((FormerIndex / lines.Length / sheetFiles.Count + DoneCounter / sheetFiles.Count) * 100))
+                linesDone += 1
+                worker.ReportProgress(CInt((linesDone / lines.Length / sheetFiles.Count + sheetsDone / sheetFiles.Count) * 100))
             Next
-            DoneCounter += 1
+            sheetsDone += 1
         Next
     End Sub
     Private Sub saveAsText(ByVal sheetFiles As Hashtable)
