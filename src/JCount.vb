@@ -1,5 +1,4 @@
 Imports Word = Microsoft.Office.Interop.Word
-Imports Excel = Microsoft.Office.Interop.Excel
 Imports System.IO
 Imports System.ComponentModel
 

@@ -1,7 +1,4 @@
-Imports JCount.Counter
-Imports Word = Microsoft.Office.Interop.Word
 Imports Excel = Microsoft.Office.Interop.Excel
-Imports Ppt = Microsoft.Office.Interop.PowerPoint
 Imports Office = Microsoft.Office.Core
 
 ''' <summary>
