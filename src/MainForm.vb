@@ -216,17 +216,17 @@ Public Class MainForm
         Else
             ' Any other state must be a CountResult, or DirectCast throws.
             Dim result As CountResult = DirectCast(e.UserState, CountResult)
-            Dim value As String = CStr(result.FileName)
+            Dim fullPath As String = CStr(result.FileName)
 
             Dim item As ListViewItem
 
             ' The sub-item order must match the ListView1 columns: name, 半角英数単語, 単語, 文字, 全角と半ｶﾅ,
             ' 文字と空白, folder. The full path is both the image key and the item Name.
-            item = ListView1.Items.Add(New ListViewItem(New String() {IO.Path.GetFileName(value),
+            item = ListView1.Items.Add(New ListViewItem(New String() {IO.Path.GetFileName(fullPath),
                             result.HanWords, result.Words, result.Chars,
                             result.ZenChars, result.CwithS,
-                            IO.Path.GetDirectoryName(value)}, value))
-            item.Name = value
+                            IO.Path.GetDirectoryName(fullPath)}, fullPath))
+            item.Name = fullPath
 
             ' These keys are the same strings as the ListView2 row labels and the ListView1 column
             ' headers.
